@@ -102,7 +102,7 @@ CloseThisFile:
         End If
 
         ' The file overrides -LOG.
-        If My.Computer.FileSystem.FileExists(UCase(UserLFM_Dir & "\`debug.txt")) Then
+        If My.Computer.FileSystem.FileExists(UserLFM_Dir & "\`debug.txt") Then
             DebugLog = True
         End If
 
@@ -1029,7 +1029,7 @@ ErrorHandlerExit:
         ' Every file in the folder is listed, including `debug.txt and the log. XferToUSB passes
         ' over names that are not SPG, APG or EPG.
         list = dir.GetFiles()
-        lfmFilenames.DataSource = list
+        lfmFilenames.DataSource = Array.ConvertAll(list, Function(f) f.Name)
         Application.DoEvents()
         If DebugLog = True Then
             LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "EXIT")
@@ -1055,7 +1055,7 @@ ErrorHandlerExit:
 
         Dim dir As New System.IO.DirectoryInfo(AlsanixPath)
         Dim list As System.IO.FileInfo() = dir.GetFiles()
-        usbFilenames.DataSource = list
+        usbFilenames.DataSource = Array.ConvertAll(list, Function(f) f.Name)
         Application.DoEvents()
 
         If DebugLog = True Then
