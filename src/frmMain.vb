@@ -113,6 +113,13 @@ CloseThisFile:
 
         Dim curResponse As String, curCommand As String, curRoutine As String
 
+        curCommand = "Check for and/or Create LFM folder"
+        ' The folder is created before the log or any list or copy uses it.
+        If My.Computer.FileSystem.DirectoryExists(UserLFM_Dir) = False Then
+            curCommand = "Create Directory" & UserLFM_Dir
+            My.Computer.FileSystem.CreateDirectory(UserLFM_Dir)
+        End If
+
         If DebugLog = True Then
             curCommand = "Open " & UserLFM_Dir & "\~LFM_ErrorLog.txt"
             ' A new StreamWriter on this path replaces the previous run's log. LogWriter must be
@@ -129,12 +136,6 @@ CloseThisFile:
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   All temporary variables should be initialized here
-        curCommand = "Check for and/or Create LFM folder"
-        ' The folder is created before any list or copy uses it.
-        If My.Computer.FileSystem.DirectoryExists(UserLFM_Dir) = False Then
-            curCommand = "Create Directory" & UserLFM_Dir
-            My.Computer.FileSystem.CreateDirectory(UserLFM_Dir)
-        End If
 
         '   INITIALIZE LFM LAYOUT
         lblLFM.Text = "LFM Folder:"

@@ -22,6 +22,27 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub PlusLog_OnAFirstRun_OpensTheLogAndKeepsRunning()
+        ' Started as a user starts it, with a fresh HOME (Documents under Mono) and no ZenleDex folder.
+        Dim home As String = IO.Path.Combine(IO.Path.GetTempPath(), "home" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(home)
+        ' CodeBase is the build folder (Location is xunit's shadow copy, without the resource reader).
+        Dim exe As String = New Uri(GetType(ZenleDex.frmMain).Assembly.CodeBase).LocalPath
+        Dim start As New ProcessStartInfo("mono", """" & exe & """ +LOG") With {.UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim running As Boolean
+        Using program As Process = Process.Start(start)
+            program.WaitForExit(8000)
+            running = Not program.HasExited
+            If running Then program.Kill()
+        End Using
+        Assert.True(running)
+        Assert.True(IO.File.Exists(IO.Path.Combine(home, "ZenleDex", "~LFM_ErrorLog.txt")))
+        IO.Directory.Delete(home, True)
+    End Sub
+
+    <Fact>
     Public Sub HelpAbout_ShowsVersionAndImages()
         Dim stick As String = Nothing
         Dim frm = NewMain(stick)
