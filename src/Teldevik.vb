@@ -50,6 +50,8 @@ ErrorHandler:
             ByVal ErrDescription As String, ByVal ErrRoutine As String,
              ByVal ErrTask As String, ByVal FNFFilename As String) As String
         Dim RtnValue As String, Tasker As String
+        ' On Error clears Err, so its Source is kept first for the log and the dialog title.
+        Dim ErrSource As String = Err.Source
         If EnableErrHandling = True Then On Error GoTo 0
         Tasker = "frmMain.MainErrorHandler" : SubLevel = SubLevel + 1
         Routine(SubLevel) = StrDup(SubLevel, "|") & Tasker
@@ -59,14 +61,14 @@ ErrorHandler:
         End If
         If DebugLog = True Then
             LogWriter.WriteLine("LFM Ver: " & Application.ProductVersion)
-            LogWriter.WriteLine(Err.Source & ": " & "RUNTIME ERROR" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+            LogWriter.WriteLine(ErrSource & ": " & "RUNTIME ERROR" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
             LogWriter.WriteLine("Encountered Err#" & ErrNumber & Chr(13) & Chr(10))
             LogWriter.WriteLine(ErrDescription & Chr(13) & Chr(10) & Chr(13) & Chr(10))
             LogWriter.WriteLine("Routine: " & ErrRoutine & Chr(13) & Chr(10))
             LogWriter.WriteLine("   Task: " & ErrTask & Chr(13) & Chr(10) & Chr(13) & Chr(10))
         End If
         ' vbDefaultButton2 makes Retry the default, the middle of Abort, Retry and Ignore.
-        mbTitle = Err.Source & ": " & "RUNTIME ERROR" : mbBtns = vbCritical Or vbAbortRetryIgnore Or vbDefaultButton2
+        mbTitle = ErrSource & ": " & "RUNTIME ERROR" : mbBtns = vbCritical Or vbAbortRetryIgnore Or vbDefaultButton2
         mbText = "Encountered Err#" & ErrNumber & Chr(13) & Chr(10)
         mbText = mbText & ErrDescription & Chr(13) & Chr(10) & Chr(13) & Chr(10)
         mbText = mbText & "Routine: " & ErrRoutine & Chr(13) & Chr(10)

@@ -32,6 +32,10 @@ Public Class frmMain
     Dim UserLFM_Dir As String = IO.Path.Combine(Environment.GetFolderPath(
                              Environment.SpecialFolder.MyDocuments),
                              "ZenleDex")
+    ''' <summary>
+    ''' Stick files that the last bulk XferToComp copied; Sort USB deletes only these from the stick.
+    ''' </summary>
+    Dim CopiedFiles As New List(Of String)
     Dim xptMouse As Integer
     Dim yptMouse As Integer
 
@@ -464,7 +468,7 @@ CloseThisFile:
     End Sub
     ''' <summary>
     ''' Sorts the stick by preset name. Every LPG and EPG preset is copied into UserLFM_Dir\Temp
-    ''' under its preset name. The stick's LPG and EPG files are then deleted, and the Temp files
+    ''' under its preset name. The stick files copied there are then deleted, and the Temp files
     ''' are copied back with fresh numbers in the order lfmFilenames lists them. The steps must stay
     ''' in this order, because deleting before the copy to Temp would lose the presets.
     ''' </summary>
@@ -495,13 +499,18 @@ CloseThisFile:
         RefreshLFMList("TEMP")
 
         curCommand = "Deleting LPG files from " & AlsanixPath
-        ' XferToUSB numbers past any file already on the stick, so the old LPG and EPG files are
-        ' removed first to let numbering start again at 01 and 001. Other files on the stick are
-        ' left alone.
-        Kill(AlsanixPath & "\*.LPG")
+        ' XferToUSB numbers past any file already on the stick, so the LPG and EPG files that went
+        ' to Temp are removed first to let numbering start again at 01 and 001. Other files on the
+        ' stick, such as a second preset of a name already in Temp or a file starting with a letter
+        ' other than S, A or E, are left alone.
+        For Each strCopied As String In CopiedFiles
+            If UCase(Microsoft.VisualBasic.Right(strCopied, 3)) = "LPG" Then Kill(strCopied)
+        Next
         Application.DoEvents()
         curCommand = "Deleting EPG friles from " & AlsanixPath
-        Kill(AlsanixPath & "\*.EPG")
+        For Each strCopied As String In CopiedFiles
+            If UCase(Microsoft.VisualBasic.Right(strCopied, 3)) = "EPG" Then Kill(strCopied)
+        Next
         Application.DoEvents()
 
         curCommand = "Calling XferToUSB(TEMP)"
@@ -534,9 +543,9 @@ CloseThisFile:
         End If
         Exit Sub
 ErrorHandlerExit:
-        ' Error 53 is "file not found", so a stick with no LPG files (or, below, no EPG files)
-        ' lets the sort carry on. The match is on the exact curCommand text, spelling included, so
-        ' these texts and the ones set before each Kill must be changed together.
+        ' Error 53 is "file not found", so an LPG file (or, below, an EPG file) already gone from
+        ' the stick lets the sort carry on. The match is on the exact curCommand text, spelling
+        ' included, so these texts and the ones set before each Kill must be changed together.
         If Err.Number = 53 And curCommand = "Deleting LPG files from " & AlsanixPath Then
             Resume Next
         End If
@@ -791,8 +800,9 @@ ErrorHandlerExit:
 
         Dim curCommand As String, curResponse As String, curRoutine As String
         Dim dataitem As String
-        ' A drag starts on any move with the left button held, using the current selection.
-        If e.Button = MouseButtons.Left Then
+        ' A drag starts on any move with the left button held, using the current selection; with
+        ' none, as on an empty list, no drag starts.
+        If e.Button = MouseButtons.Left And usbFilenames.SelectedIndex <> -1 Then
             dataitem = usbFilenames.Items(usbFilenames.SelectedIndex).ToString
             curCommand = "DoDragDrop Effect:Move Filename=" & dataitem
             Dim eft As DragDropEffects = DoDragDrop(dataitem, DragDropEffects.Move)
@@ -829,7 +839,8 @@ SetActiveRoutine:
         SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
-        SelectedPathFilename = usbFilenames.SelectedItem.ToString
+        ' SelectedItem is Nothing on an empty list; CStr keeps that, and the Case Else clears the path.
+        SelectedPathFilename = CStr(usbFilenames.SelectedItem)
 
         ' The comparison is case-sensitive, so only upper-case EPG and LPG names enable Open.
         Select Case Microsoft.VisualBasic.Right(SelectedPathFilename, 3)
@@ -885,8 +896,8 @@ ErrorHandlerExit:
         Dim strGoodChars As String()
         Dim i As Byte
         Dim strCheckChar As String
-        strBadChars = {"/", ":", "*", "?", """", "<", ">", "|"}
-        strGoodChars = {"⁄", ";", "º", "‽", "'", "◄", "►", "│"}
+        strBadChars = {"/", ":", "*", "?", """", "<", ">", "|", "\"}
+        strGoodChars = {"⁄", ";", "º", "‽", "'", "◄", "►", "│", "∖"}
         i = 0
         For Each strCheckChar In strBadChars
             i = i + 1
@@ -963,9 +974,9 @@ ErrorHandlerExit:
 
         Dim curCommand As String, curResponse As String, curRoutine As String
 
-        ' The match is case-sensitive and anywhere in the full path, so a stick file such as
-        ' SUPSET01.LPG is refused.
-        If InStr(PathFilename, "SU") Then
+        ' The match is on the first two letters of the file name, in any case, so a stick file such
+        ' as SUPSET01.LPG is refused whatever folder holds it.
+        If UCase(Mid(PathFilename, InStrRev(PathFilename, "\") + 1, 2)) = "SU" Then
             mbTitle = "FEATURE NOT IMPLEMENTED"
             mbBtns = MsgBoxStyle.OkOnly
             mbStyle = MsgBoxStyle.Information
@@ -1145,6 +1156,7 @@ ErrorHandlerExit:
             TotalExists As Integer, strSrc As String, strDest As String, strExt As String,
             strSource As String, zCtr As Integer
 
+        CopiedFiles.Clear()
         Select Case Temp
             Case ""
                 DestDir = UserLFM_Dir
@@ -1162,6 +1174,9 @@ ErrorHandlerExit:
         ' usbFilenames_SelectedIndexChanged and DisplayFileInfo again.
         isWorkingOnList = True
         If Temp = "" Or Temp = "TEMP" Then
+            ' The highlight is put back after the loop, so that it still names the file in
+            ' SelectedPathFilename that Open, double-click and Enter use.
+            Dim zSelected As Integer = usbFilenames.SelectedIndex
             For zCtr = 0 To usbFilenames.Items.Count - 1
                 usbFilenames.SelectedIndex = zCtr
                 strFilename = usbFilenames.SelectedItem.ToString
@@ -1190,6 +1205,7 @@ ErrorHandlerExit:
                                     If My.Computer.FileSystem.FileExists(strDest) = False Then
                                         curCommand = "'A' Series: Xfer files " & strSrc & " to " & strDest
                                         FileCopy(strSrc, strDest)
+                                        CopiedFiles.Add(strSrc)
                                         TotalWork += 1
                                     Else
                                         TotalExists += 1
@@ -1201,6 +1217,7 @@ ErrorHandlerExit:
                                     If My.Computer.FileSystem.FileExists(strDest) = False Then
                                         curCommand = "'A' Series: Xfer files " & strSrc & " to " & strDest
                                         FileCopy(strSrc, strDest)
+                                        CopiedFiles.Add(strSrc)
                                         TotalWork += 1
                                     Else
                                         TotalExists += 1
@@ -1212,6 +1229,7 @@ ErrorHandlerExit:
                                     If My.Computer.FileSystem.FileExists(strDest) = False Then
                                         curCommand = "'A' Series: Xfer files " & strSrc & " to " & strDest
                                         FileCopy(strSrc, strDest)
+                                        CopiedFiles.Add(strSrc)
                                         TotalWork += 1
                                     Else
                                         TotalExists += 1
@@ -1221,6 +1239,7 @@ ErrorHandlerExit:
                 End Select
                 Application.DoEvents()
             Next zCtr
+            usbFilenames.SelectedIndex = zSelected
         Else
             ' Single-file mode asks the user when the name is taken.
             strFilename = Temp
@@ -1550,6 +1569,9 @@ ErrorHandlerExit:
         isWorkingOnList = False
         Me.Cursor = Cursors.Default
         lblFilesPresetname.Text = "                "
+        ' The reload skipped usbFilenames_SelectedIndexChanged; it runs once now, so that
+        ' SelectedPathFilename, Open and the label follow the highlighted file.
+        usbFilenames_SelectedIndexChanged(usbFilenames, EventArgs.Empty)
 ExitSubroutine:
         If DebugLog = True Then
             LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "EXIT")
@@ -1559,6 +1581,9 @@ ExitSubroutine:
         End If
         Exit Sub
 ErrorHandlerExit:
+        ' An Abort answer ends the program with End, so the song list lines written so far are
+        ' put on the stick first.
+        If SongList IsNot Nothing Then SongList.Flush()
         curResponse = MainErrorHandler(Err.Number, Err.Description, Routine(SubLevel), curCommand, curRoutine)
         If curResponse = "RETRY" Then Resume
         If curResponse = "IGNORE" Then Resume Next

@@ -47,7 +47,8 @@ Public Class EditorTests
                      caption = f.Text
                      If isEditor Then f.Close() Else Press(f, "OK")
                  End Sub)
-        frm.OpenPresetFile(IO.Path.Combine(stick, "SUPSET01.LPG"))
+        ' The path as usbFilenames_SelectedIndexChanged builds it.
+        frm.OpenPresetFile(stick & "\SUPSET01.LPG")
         Assert.False(isEditor)
         Assert.Equal("FEATURE NOT IMPLEMENTED", caption)
     End Sub

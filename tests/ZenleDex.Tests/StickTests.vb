@@ -25,10 +25,20 @@ Public Class StickTests
         Dim stick As String = Nothing
         Dim frm = NewMain(stick, Presets)
         IO.File.WriteAllText(IO.Path.Combine(LfmDir(), "Ballad Piano.APG"), "kept")
+        frm.usbFilenames.SelectedItem = "APSET002.LPG"
         frm.MnuFileXferToComputer_Click(frm, EventArgs.Empty)
         Assert.Equal({"Ballad Piano.APG", "Jazz⁄Swing.EPG", "Rock Drive.SPG", "Waltz Classic.APG"}, Items(frm.lfmFilenames))
         Assert.Equal("Waltz Classic   ", Teldevik.DisplayFileInfo(IO.Path.Combine(LfmDir(), "Waltz Classic.APG")))
         Assert.Equal("kept", IO.File.ReadAllText(IO.Path.Combine(LfmDir(), "Ballad Piano.APG")))
+
+        ' Open after the transfer takes the highlighted stick file.
+        Dim highlighted As String = stick & "\" & CStr(frm.usbFilenames.SelectedItem), opened As String = Nothing
+        OnDialog(Sub(f)
+                     opened = f.Text
+                     f.Close()
+                 End Sub)
+        frm.MnuFileOpen_Click(frm, EventArgs.Empty)
+        Assert.Equal(highlighted, opened)
     End Sub
 
     <Fact>
@@ -79,6 +89,10 @@ Public Class StickTests
     Public Sub SortUSB_RenumbersThePresetsInNameOrder()
         Dim stick As String = Nothing
         Dim frm = NewMain(stick, Presets)
+        ' A second preset of a name already taken, and a file with another first letter, are kept.
+        WritePreset(IO.Path.Combine(stick, "APSET003.LPG"), "Waltz Classic")
+        WritePreset(IO.Path.Combine(stick, "BPSET001.LPG"), "Bossa Nova")
+        frm.RefreshUSBList()
         Dim message As String = Nothing
         OnDialog(Sub(f)
                      ' Mono's message box draws its text itself; the text stands in one of its fields.
@@ -92,6 +106,8 @@ Public Class StickTests
         Assert.Equal("Waltz Classic   ", Teldevik.DisplayFileInfo(IO.Path.Combine(stick, "APSET002.LPG")))
         Assert.Equal("Jazz/Swing      ", Teldevik.DisplayFileInfo(IO.Path.Combine(stick, "EPSET001.EPG")))
         Assert.Equal("Rock Drive      ", Teldevik.DisplayFileInfo(IO.Path.Combine(stick, "SUPSET01.LPG")))
+        Assert.Equal("Waltz Classic   ", Teldevik.DisplayFileInfo(IO.Path.Combine(stick, "APSET003.LPG")))
+        Assert.Equal("Bossa Nova      ", Teldevik.DisplayFileInfo(IO.Path.Combine(stick, "BPSET001.LPG")))
         Assert.True(IO.File.Exists(IO.Path.Combine(stick, "ABOUT.TXT")))
         Assert.False(IO.Directory.Exists(IO.Path.Combine(LfmDir(), "Temp")))
     End Sub
