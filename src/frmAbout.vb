@@ -33,8 +33,6 @@ ErrorHandler:
         ' Replaces the designer placeholder text with the file version of the running executable.
         lblVersionInfo.Text = FileVersionInfo.GetVersionInfo(Application.ExecutablePath).FileVersion
 
-        lblVersionInfo.Text = FileVersionInfo.GetVersionInfo(Application.ExecutablePath).FileVersion
-
         If Teldevik.DebugLog Then Teldevik.LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Teldevik.Routine(Teldevik.SubLevel) & " - EXIT")
         Teldevik.SubLevel -= 1
         Exit Sub

@@ -371,7 +371,7 @@ ErrorHandlerExit:
             curCommand = "DoDragDrop Effect:Move Filename:" & dataitem
             ' DoDragDrop returns only when the drag ends, so any drop handler and its transfer
             ' have finished by then.
-            Dim eft As DragDropEffects = DoDragDrop(dataitem, DragDropEffects.Move)
+            DoDragDrop(dataitem, DragDropEffects.Move)
         End If
 
         If DebugLog = True Then
@@ -482,7 +482,6 @@ CloseThisFile:
 
         Dim curCommand As String, curResponse As String, curRoutine As String
 
-        Dim PleaseWaitBox As New FolderBrowserDialog
         Dim TempFolder As String
 
         lblFilesPresetname.Text = "WORKING"
@@ -805,7 +804,7 @@ ErrorHandlerExit:
         If e.Button = MouseButtons.Left And usbFilenames.SelectedIndex <> -1 Then
             dataitem = usbFilenames.Items(usbFilenames.SelectedIndex).ToString
             curCommand = "DoDragDrop Effect:Move Filename=" & dataitem
-            Dim eft As DragDropEffects = DoDragDrop(dataitem, DragDropEffects.Move)
+            DoDragDrop(dataitem, DragDropEffects.Move)
         End If
 
         If ActiveRoutine <> THISROUTINE Then
@@ -891,7 +890,6 @@ ErrorHandlerExit:
         ' A Byte holds InStr positions up to 255; the callers in this form pass at most 15
         ' characters.
         Dim intBad As Byte
-        Dim intLen As Byte
         Dim strBadChars As String()
         Dim strGoodChars As String()
         Dim i As Byte
