@@ -242,6 +242,5 @@ Partial Class frmMain
     Friend WithEvents MnuHelp As ToolStripMenuItem
     Friend WithEvents mnuHelpAbout As ToolStripMenuItem
     Friend WithEvents BtnRefresh As Button
-    Friend WithEvents tipMain As ToolTip
     Friend WithEvents ttpMain As ToolTip
 End Class
