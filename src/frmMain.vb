@@ -136,7 +136,7 @@ CloseThisFile:
         End If
 
         '   All GLOBAL VARIABLES AND OBJECTS should be initialized here
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   All temporary variables should be initialized here
@@ -290,7 +290,7 @@ ErrorHandlerExit:
         Const THISROUTINE As String = "lfmFilenames_DragDrop"
 
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
 
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
@@ -327,7 +327,7 @@ ErrorHandlerExit:
         Const THISROUTINE As String = "lfmFilenames_DragOver"
 
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   GENERAL VARIABLES DECLARATION
@@ -356,7 +356,7 @@ ErrorHandlerExit:
         End If
         Const THISROUTINE As String = "lfmFilenames_MouseDown"
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
 
         If DebugLog = True Then
             LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
@@ -671,7 +671,7 @@ ErrorHandlerExit:
         Const THISROUTINE As String = "usbFilenames_DragDrop"
 
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   GENERAL VARIABLES
@@ -703,7 +703,7 @@ ErrorHandlerExit:
         Const THISROUTINE As String = "usbFilenames_DragOver"
 
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   GENERAL VARIABLES DECLARATION
@@ -731,7 +731,7 @@ ErrorHandlerExit:
         Const THISROUTINE As String = "usbFilenames_KeyDown"
 
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   GENERAL VARIABLES
@@ -761,7 +761,7 @@ ErrorHandlerExit:
         End If
         Const THISROUTINE As String = "usbFilenames_MouseDown"
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
 
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
@@ -793,7 +793,7 @@ ErrorHandlerExit:
         ' MouseMove fires repeatedly. ENTER and EXIT are logged only when the previous run was not
         ' this routine, and ActiveRoutine is set at the end for that check.
         If ActiveRoutine <> THISROUTINE Then
-            SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+            SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
             If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
         End If
 
@@ -835,7 +835,7 @@ SetActiveRoutine:
 
         Const THISROUTINE As String = "usbFilenames_SelectedIndexChanged"
 
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         ' SelectedItem is Nothing on an empty list; CStr keeps that, and the Case Else clears the path.
@@ -881,7 +881,7 @@ ErrorHandlerExit:
         Const THISROUTINE As String = "CheckName"
 
         '   DOC VARIABLES
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   GENERAL VARIABLES DECLARATION
@@ -932,7 +932,7 @@ ErrorHandlerExit:
         End If
         Const THISROUTINE As String = "MsgInsertUSB"
         SubLevel += 1
-        Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         Dim curCommand As String, curResponse As String, curRoutine As String
@@ -967,7 +967,7 @@ ErrorHandlerExit:
         End If
         Const THISROUTINE As String = "OpenPresetFile"
         SubLevel += 1
-        Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         Dim curCommand As String, curResponse As String, curRoutine As String
@@ -1016,7 +1016,7 @@ ErrorHandlerExit:
         End If
         Const THISROUTINE As String = "RefreshLFM"
         SubLevel += 1
-        Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         Dim curCommand As String, curResponse As String, curRoutine As String
@@ -1058,7 +1058,7 @@ ErrorHandlerExit:
             On Error GoTo ErrorHandlerExit
         End If
         Const THISROUTINE As String = "RefreshUSB"
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         Dim curCommand As String, curResponse As String, curRoutine As String
@@ -1086,7 +1086,7 @@ ErrorHandlerExit:
         End If
         Const THISROUTINE As String = "SelectUSBDrive"
         SubLevel += 1
-        Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         Dim curCommand As String, curResponse As String, curRoutine As String
@@ -1145,7 +1145,7 @@ ErrorHandlerExit:
             On Error GoTo ErrorHandlerExit
         End If
         Const THISROUTINE As String = "XferToComp"
-        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        SubLevel += 1 : Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         Dim curCommand As String, curResponse As String, curRoutine As String
@@ -1425,7 +1425,7 @@ ErrorHandlerExit:
         End If
         Const THISROUTINE As String = "XferToUSB"
         SubLevel += 1
-        Routine(SubLevel) = StrDup(SubLevel, "|").ToString & THISROUTINE
+        Routine(SubLevel) = StrDup(SubLevel, "|") & THISROUTINE
         If DebugLog Then LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " & Routine(SubLevel) & " - " & "ENTER")
 
         '   Other Variables
