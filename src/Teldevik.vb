@@ -61,18 +61,18 @@ ErrorHandler:
         End If
         If DebugLog = True Then
             LogWriter.WriteLine("LFM Ver: " & Application.ProductVersion)
-            LogWriter.WriteLine(ErrSource & ": " & "RUNTIME ERROR" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
-            LogWriter.WriteLine("Encountered Err#" & ErrNumber & Chr(13) & Chr(10))
-            LogWriter.WriteLine(ErrDescription & Chr(13) & Chr(10) & Chr(13) & Chr(10))
-            LogWriter.WriteLine("Routine: " & ErrRoutine & Chr(13) & Chr(10))
-            LogWriter.WriteLine("   Task: " & ErrTask & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+            LogWriter.WriteLine(ErrSource & ": " & "RUNTIME ERROR" & vbCrLf & vbCrLf)
+            LogWriter.WriteLine("Encountered Err#" & ErrNumber & vbCrLf)
+            LogWriter.WriteLine(ErrDescription & vbCrLf & vbCrLf)
+            LogWriter.WriteLine("Routine: " & ErrRoutine & vbCrLf)
+            LogWriter.WriteLine("   Task: " & ErrTask & vbCrLf & vbCrLf)
         End If
         ' vbDefaultButton2 makes Retry the default, the middle of Abort, Retry and Ignore.
         mbTitle = ErrSource & ": " & "RUNTIME ERROR" : mbBtns = vbCritical Or vbAbortRetryIgnore Or vbDefaultButton2
-        mbText = "Encountered Err#" & ErrNumber & Chr(13) & Chr(10)
-        mbText = mbText & ErrDescription & Chr(13) & Chr(10) & Chr(13) & Chr(10)
-        mbText = mbText & "Routine: " & ErrRoutine & Chr(13) & Chr(10)
-        mbText = mbText & "    Task: " & ErrTask & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+        mbText = "Encountered Err#" & ErrNumber & vbCrLf
+        mbText = mbText & ErrDescription & vbCrLf & vbCrLf
+        mbText = mbText & "Routine: " & ErrRoutine & vbCrLf
+        mbText = mbText & "    Task: " & ErrTask & vbCrLf & vbCrLf
         mbText = mbText & "LFM Ver: " & Application.ProductVersion
         mbResp = MsgBox(mbText, mbBtns, mbTitle)
         If mbResp = vbRetry Then
