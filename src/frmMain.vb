@@ -1152,7 +1152,7 @@ ErrorHandlerExit:
 
         Dim DestDir As String, strFilename As String, TotalWork As Integer, NewName As String,
             TotalExists As Integer, strSrc As String, strDest As String, strExt As String,
-            strSource As String, zCtr As Integer
+            zCtr As Integer
 
         CopiedFiles.Clear()
         Select Case Temp
@@ -1178,8 +1178,7 @@ ErrorHandlerExit:
             For zCtr = 0 To usbFilenames.Items.Count - 1
                 usbFilenames.SelectedIndex = zCtr
                 strFilename = usbFilenames.SelectedItem.ToString
-                strSource = AlsanixPath
-                strSrc = strSource & "\" & strFilename
+                strSrc = AlsanixPath & "\" & strFilename
                 ' Upper-cased here, so lower-case extensions are accepted, unlike in
                 ' usbFilenames_SelectedIndexChanged.
                 strExt = UCase(Microsoft.VisualBasic.Right(strFilename, 3))
@@ -1196,7 +1195,7 @@ ErrorHandlerExit:
                                     ' characters SwapOutBadChars lists are swapped, and spaces at
                                     ' the ends are trimmed. For example, "Jazz/Swing" from an A
                                     ' file gives "Jazz⁄Swing.APG".
-                                    NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSource & "\" & strFilename), 15))
+                                    NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSrc), 15))
                                     strDest = DestDir & "\" & Trim(NewName) & ".SPG"
                                     ' Bulk mode never overwrites and never asks: a name already in
                                     ' the folder is only counted in TotalExists.
@@ -1210,7 +1209,7 @@ ErrorHandlerExit:
                                     End If
                                 Case "A"
                                     curCommand = "Calling Checkname & DisplayFileInfo"
-                                    NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSource & "\" & strFilename), 15))
+                                    NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSrc), 15))
                                     strDest = DestDir & "\" & Trim(NewName) & ".APG"
                                     If My.Computer.FileSystem.FileExists(strDest) = False Then
                                         curCommand = "'A' Series: Xfer files " & strSrc & " to " & strDest
@@ -1222,7 +1221,7 @@ ErrorHandlerExit:
                                     End If
                                 Case "E"
                                     curCommand = "Calling Checkname & DisplayFileInfo"
-                                    NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSource & "\" & strFilename), 15))
+                                    NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSrc), 15))
                                     strDest = DestDir & "\" & Trim(NewName) & ".EPG"
                                     If My.Computer.FileSystem.FileExists(strDest) = False Then
                                         curCommand = "'A' Series: Xfer files " & strSrc & " to " & strDest
@@ -1241,8 +1240,7 @@ ErrorHandlerExit:
         Else
             ' Single-file mode asks the user when the name is taken.
             strFilename = Temp
-            strSource = AlsanixPath
-            strSrc = strSource & "\" & strFilename
+            strSrc = AlsanixPath & "\" & strFilename
             strExt = UCase(Microsoft.VisualBasic.Right(strFilename, 3))
             Select Case strExt
                 Case "LPG", "EPG"
@@ -1250,7 +1248,7 @@ ErrorHandlerExit:
                         Select Case UCase(Microsoft.VisualBasic.Left(strFilename, 1))
                             Case "S"
                                 curCommand = "Calling Checkname & DisplayFileInfo"
-                                NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSource & "\" & strFilename), 15))
+                                NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSrc), 15))
                                 strDest = DestDir & "\" & Trim(NewName) & ".SPG"
                                 If My.Computer.FileSystem.FileExists(strDest) = False Then
                                     curCommand = "'S' Series: Xfer file " & strSrc & " to " & strDest
@@ -1302,7 +1300,7 @@ ErrorHandlerExit:
                                 End If
                             Case "A"
                                 curCommand = "Calling Checkname & DisplayFileInfo"
-                                NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSource & "\" & strFilename), 15))
+                                NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSrc), 15))
                                 strDest = DestDir & "\" & Trim(NewName) & ".APG"
                                 If My.Computer.FileSystem.FileExists(strDest) = False Then
                                     curCommand = "'A' Series: Xfer file " & strSrc & " to " & strDest
@@ -1347,7 +1345,7 @@ ErrorHandlerExit:
                                 End If
                             Case "E"
                                 curCommand = "Calling Checkname & DisplayFileInfo"
-                                NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSource & "\" & strFilename), 15))
+                                NewName = SwapOutBadChars(Microsoft.VisualBasic.Left(DisplayFileInfo(strSrc), 15))
                                 strDest = DestDir & "\" & Trim(NewName) & ".EPG"
                                 If My.Computer.FileSystem.FileExists(strDest) = False Then
                                     curCommand = "'E' Series: Xfer file " & strSrc & " to " & strDest
@@ -1433,7 +1431,7 @@ ErrorHandlerExit:
         ' Shows WORKING while the copy runs; both are reset after RefreshUSBList.
         lblFilesPresetname.Text = "    WORKING     "
         Cursor = Cursors.WaitCursor
-        Dim DestDir As String, SrcFileName As String, DestFilename As String, SrcDrive As String, SrcDir As String,
+        Dim DestDir As String, SrcFileName As String, DestFilename As String, SrcDir As String,
             SrcExt As String, sCtr As Integer, Suprom As Integer, APSet As Integer, EPset As Integer, SongList As System.IO.StreamWriter
 
         '   Temp Parameter determines where to get source file from lfmFilenames, or temp in lfmFilenames
@@ -1468,7 +1466,6 @@ ErrorHandlerExit:
             For fileCtr As Integer = 0 To lfmFilenames.Items.Count - 1
                 lfmFilenames.SelectedIndex = fileCtr
                 SrcFileName = lfmFilenames.SelectedItem.ToString
-                SrcDrive = AlsanixPath
                 ' Holds the full path of the file being read, under DestDir.
                 SrcDir = DestDir & "\" & SrcFileName
                 SrcExt = UCase(Microsoft.VisualBasic.Right(SrcFileName, 3))
@@ -1479,12 +1476,12 @@ ErrorHandlerExit:
                         Suprom += 1
                         ' For example, the third SPG file on an empty stick becomes SUPSET03.LPG.
                         ' Past 99 the "00" format widens, giving SUPSET100.LPG.
-                        DestFilename = SrcDrive & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                        DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
                         ' Numbers already taken on the stick are skipped, so nothing there is
                         ' overwritten.
                         Do While My.Computer.FileSystem.FileExists(DestFilename)
                             Suprom += 1
-                            DestFilename = SrcDrive & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                            DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
                         Loop
                         curCommand = "'S' Series: Xfer files " & SrcDir & " to " & DestFilename
                         FileCopy(SrcDir, DestFilename)
@@ -1494,12 +1491,12 @@ ErrorHandlerExit:
                         sCtr += 1
                     Case "APG"
                         APSet += 1
-                        DestFilename = SrcDrive & "\APSET" & Format(APSet, "000") & ".LPG"
+                        DestFilename = AlsanixPath & "\APSET" & Format(APSet, "000") & ".LPG"
                         ' With APSET001.LPG already present, the first APG file goes to
                         ' APSET002.LPG.
                         Do While My.Computer.FileSystem.FileExists(DestFilename)
                             APSet += 1
-                            DestFilename = SrcDrive & "\APSET" & Format(APSet, "000") & ".LPG"
+                            DestFilename = AlsanixPath & "\APSET" & Format(APSet, "000") & ".LPG"
                         Loop
                         curCommand = "'A' Series: Xfer files " & SrcDir & " to " & DestFilename
                         FileCopy(SrcDir, DestFilename)
@@ -1507,10 +1504,10 @@ ErrorHandlerExit:
                         sCtr += 1
                     Case "EPG"
                         EPset += 1
-                        DestFilename = SrcDrive & "\EPSET" & Format(EPset, "000") & ".EPG"
+                        DestFilename = AlsanixPath & "\EPSET" & Format(EPset, "000") & ".EPG"
                         Do While My.Computer.FileSystem.FileExists(DestFilename)
                             EPset += 1
-                            DestFilename = SrcDrive & "\EPSET" & Format(EPset, "000") & ".EPG"
+                            DestFilename = AlsanixPath & "\EPSET" & Format(EPset, "000") & ".EPG"
                         Loop
                         SongList.WriteLine(SrcFileName & "_#" & Format(EPset, "000"))
                         curCommand = "'E' Series: Xfer files " & SrcDir & " to " & DestFilename
@@ -1524,36 +1521,35 @@ ErrorHandlerExit:
         Else
             ' A single dropped file gets the first free number in its series.
             SrcFileName = Temp
-            SrcDrive = AlsanixPath
             SrcDir = DestDir & "\" & SrcFileName
             SrcExt = UCase(Microsoft.VisualBasic.Right(SrcFileName, 3))
             Select Case SrcExt
                 Case "SPG"
                     Suprom += 1
-                    DestFilename = SrcDrive & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                    DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
                     Do While My.Computer.FileSystem.FileExists(DestFilename)
                         Suprom += 1
-                        DestFilename = SrcDrive & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                        DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
                     Loop
                     curCommand = "'S' Series: Xfer file " & SrcDir & " to " & DestFilename
                     FileCopy(SrcDir, DestFilename)
                     sCtr += 1
                 Case "APG"
                     APSet += 1
-                    DestFilename = SrcDrive & "\APSET" & Format(APSet, "000") & ".LPG"
+                    DestFilename = AlsanixPath & "\APSET" & Format(APSet, "000") & ".LPG"
                     Do While My.Computer.FileSystem.FileExists(DestFilename)
                         APSet += 1
-                        DestFilename = SrcDrive & "\APSET" & Format(APSet, "000") & ".LPG"
+                        DestFilename = AlsanixPath & "\APSET" & Format(APSet, "000") & ".LPG"
                     Loop
                     curCommand = "'A' Series: Xfer file " & SrcDir & " to " & DestFilename
                     FileCopy(SrcDir, DestFilename)
                     sCtr += 1
                 Case "EPG"
                     EPset += 1
-                    DestFilename = SrcDrive & "\EPSET" & Format(EPset, "000") & ".EPG"
+                    DestFilename = AlsanixPath & "\EPSET" & Format(EPset, "000") & ".EPG"
                     Do While My.Computer.FileSystem.FileExists(DestFilename)
                         EPset += 1
-                        DestFilename = SrcDrive & "\EPSET" & Format(EPset, "000") & ".EPG"
+                        DestFilename = AlsanixPath & "\EPSET" & Format(EPset, "000") & ".EPG"
                     Loop
                     curCommand = "'E' Series: Xfer file " & SrcDir & " to " & DestFilename
                     FileCopy(SrcDir, DestFilename)
