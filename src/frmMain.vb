@@ -1431,19 +1431,19 @@ ErrorHandlerExit:
         ' Shows WORKING while the copy runs; both are reset after RefreshUSBList.
         lblFilesPresetname.Text = "    WORKING     "
         Cursor = Cursors.WaitCursor
-        Dim DestDir As String, SrcFileName As String, DestFilename As String, SrcDir As String,
+        Dim SrcDir As String, SrcFileName As String, DestFilename As String, SrcPathFilename As String,
             SrcExt As String, sCtr As Integer, Suprom As Integer, APSet As Integer, EPset As Integer, SongList As System.IO.StreamWriter
 
         '   Temp Parameter determines where to get source file from lfmFilenames, or temp in lfmFilenames
         Select Case Temp
             Case ""
-                DestDir = UserLFM_Dir
+                SrcDir = UserLFM_Dir
                 ' Songlist.txt on the stick is rewritten from scratch, not appended, in both bulk
                 ' modes.
                 SongList = My.Computer.FileSystem.OpenTextFileWriter(AlsanixPath & "\Songlist.txt", False)
             Case "TEMP"
-                DestDir = UserLFM_Dir & "\Temp"
-                If My.Computer.FileSystem.DirectoryExists(DestDir) = False Then
+                SrcDir = UserLFM_Dir & "\Temp"
+                If My.Computer.FileSystem.DirectoryExists(SrcDir) = False Then
                     mbTitle = "MISSING TEMPORARY FOLDER"
                     mbText = "You're attempting to sort files from the TEMP folder on the computer, _
                             but for some reason it's missing" & vbNewLine & vbNewLine
@@ -1456,7 +1456,7 @@ ErrorHandlerExit:
                 SongList = My.Computer.FileSystem.OpenTextFileWriter(AlsanixPath & "\Songlist.txt", False)
             ' A single-file drop opens no song list and writes no line to it.
             Case Else
-                DestDir = UserLFM_Dir
+                SrcDir = UserLFM_Dir
         End Select
 
         ' RefreshUSBList rebinds usbFilenames at the end while this is still set, so
@@ -1466,8 +1466,8 @@ ErrorHandlerExit:
             For fileCtr As Integer = 0 To lfmFilenames.Items.Count - 1
                 lfmFilenames.SelectedIndex = fileCtr
                 SrcFileName = lfmFilenames.SelectedItem.ToString
-                ' Holds the full path of the file being read, under DestDir.
-                SrcDir = DestDir & "\" & SrcFileName
+                ' Holds the full path of the file being read, under SrcDir.
+                SrcPathFilename = SrcDir & "\" & SrcFileName
                 SrcExt = UCase(Microsoft.VisualBasic.Right(SrcFileName, 3))
                 Select Case SrcExt
                     Case "SPG"
@@ -1483,8 +1483,8 @@ ErrorHandlerExit:
                             Suprom += 1
                             DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
                         Loop
-                        curCommand = "'S' Series: Xfer files " & SrcDir & " to " & DestFilename
-                        FileCopy(SrcDir, DestFilename)
+                        curCommand = "'S' Series: Xfer files " & SrcPathFilename & " to " & DestFilename
+                        FileCopy(SrcPathFilename, DestFilename)
                         ' The song list pairs the computer file name with the number it was given,
                         ' e.g. "Waltz.SPG_#03".
                         SongList.WriteLine(SrcFileName & "_#" & Format(Suprom, "00"))
@@ -1498,8 +1498,8 @@ ErrorHandlerExit:
                             APSet += 1
                             DestFilename = AlsanixPath & "\APSET" & Format(APSet, "000") & ".LPG"
                         Loop
-                        curCommand = "'A' Series: Xfer files " & SrcDir & " to " & DestFilename
-                        FileCopy(SrcDir, DestFilename)
+                        curCommand = "'A' Series: Xfer files " & SrcPathFilename & " to " & DestFilename
+                        FileCopy(SrcPathFilename, DestFilename)
                         SongList.WriteLine(SrcFileName & "_#" & Format(APSet, "000"))
                         sCtr += 1
                     Case "EPG"
@@ -1510,8 +1510,8 @@ ErrorHandlerExit:
                             DestFilename = AlsanixPath & "\EPSET" & Format(EPset, "000") & ".EPG"
                         Loop
                         SongList.WriteLine(SrcFileName & "_#" & Format(EPset, "000"))
-                        curCommand = "'E' Series: Xfer files " & SrcDir & " to " & DestFilename
-                        FileCopy(SrcDir, DestFilename)
+                        curCommand = "'E' Series: Xfer files " & SrcPathFilename & " to " & DestFilename
+                        FileCopy(SrcPathFilename, DestFilename)
                         sCtr += 1
                 End Select
                 Application.DoEvents()
@@ -1521,7 +1521,7 @@ ErrorHandlerExit:
         Else
             ' A single dropped file gets the first free number in its series.
             SrcFileName = Temp
-            SrcDir = DestDir & "\" & SrcFileName
+            SrcPathFilename = SrcDir & "\" & SrcFileName
             SrcExt = UCase(Microsoft.VisualBasic.Right(SrcFileName, 3))
             Select Case SrcExt
                 Case "SPG"
@@ -1531,8 +1531,8 @@ ErrorHandlerExit:
                         Suprom += 1
                         DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
                     Loop
-                    curCommand = "'S' Series: Xfer file " & SrcDir & " to " & DestFilename
-                    FileCopy(SrcDir, DestFilename)
+                    curCommand = "'S' Series: Xfer file " & SrcPathFilename & " to " & DestFilename
+                    FileCopy(SrcPathFilename, DestFilename)
                     sCtr += 1
                 Case "APG"
                     APSet += 1
@@ -1541,8 +1541,8 @@ ErrorHandlerExit:
                         APSet += 1
                         DestFilename = AlsanixPath & "\APSET" & Format(APSet, "000") & ".LPG"
                     Loop
-                    curCommand = "'A' Series: Xfer file " & SrcDir & " to " & DestFilename
-                    FileCopy(SrcDir, DestFilename)
+                    curCommand = "'A' Series: Xfer file " & SrcPathFilename & " to " & DestFilename
+                    FileCopy(SrcPathFilename, DestFilename)
                     sCtr += 1
                 Case "EPG"
                     EPset += 1
@@ -1551,8 +1551,8 @@ ErrorHandlerExit:
                         EPset += 1
                         DestFilename = AlsanixPath & "\EPSET" & Format(EPset, "000") & ".EPG"
                     Loop
-                    curCommand = "'E' Series: Xfer file " & SrcDir & " to " & DestFilename
-                    FileCopy(SrcDir, DestFilename)
+                    curCommand = "'E' Series: Xfer file " & SrcPathFilename & " to " & DestFilename
+                    FileCopy(SrcPathFilename, DestFilename)
                     sCtr += 1
             End Select
             Application.DoEvents()
