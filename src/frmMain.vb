@@ -1432,7 +1432,7 @@ ErrorHandlerExit:
         lblFilesPresetname.Text = "    WORKING     "
         Cursor = Cursors.WaitCursor
         Dim SrcDir As String, SrcFileName As String, DestFilename As String, SrcPathFilename As String,
-            SrcExt As String, sCtr As Integer, Suprom As Integer, APSet As Integer, EPset As Integer, SongList As System.IO.StreamWriter
+            SrcExt As String, sCtr As Integer, SUPSet As Integer, APSet As Integer, EPset As Integer, SongList As System.IO.StreamWriter
 
         '   Temp Parameter determines where to get source file from lfmFilenames, or temp in lfmFilenames
         Select Case Temp
@@ -1473,21 +1473,21 @@ ErrorHandlerExit:
                     Case "SPG"
                         ' Each series has its own counter, starting from zero on every call, so
                         ' the search for a free number begins at 01 or 001 each time.
-                        Suprom += 1
+                        SUPSet += 1
                         ' For example, the third SPG file on an empty stick becomes SUPSET03.LPG.
                         ' Past 99 the "00" format widens, giving SUPSET100.LPG.
-                        DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                        DestFilename = AlsanixPath & "\SUPSET" & Format(SUPSet, "00") & ".LPG"
                         ' Numbers already taken on the stick are skipped, so nothing there is
                         ' overwritten.
                         Do While My.Computer.FileSystem.FileExists(DestFilename)
-                            Suprom += 1
-                            DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                            SUPSet += 1
+                            DestFilename = AlsanixPath & "\SUPSET" & Format(SUPSet, "00") & ".LPG"
                         Loop
                         curCommand = "'S' Series: Xfer files " & SrcPathFilename & " to " & DestFilename
                         FileCopy(SrcPathFilename, DestFilename)
                         ' The song list pairs the computer file name with the number it was given,
                         ' e.g. "Waltz.SPG_#03".
-                        SongList.WriteLine(SrcFileName & "_#" & Format(Suprom, "00"))
+                        SongList.WriteLine(SrcFileName & "_#" & Format(SUPSet, "00"))
                         sCtr += 1
                     Case "APG"
                         APSet += 1
@@ -1525,11 +1525,11 @@ ErrorHandlerExit:
             SrcExt = UCase(Microsoft.VisualBasic.Right(SrcFileName, 3))
             Select Case SrcExt
                 Case "SPG"
-                    Suprom += 1
-                    DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                    SUPSet += 1
+                    DestFilename = AlsanixPath & "\SUPSET" & Format(SUPSet, "00") & ".LPG"
                     Do While My.Computer.FileSystem.FileExists(DestFilename)
-                        Suprom += 1
-                        DestFilename = AlsanixPath & "\SUPSET" & Format(Suprom, "00") & ".LPG"
+                        SUPSet += 1
+                        DestFilename = AlsanixPath & "\SUPSET" & Format(SUPSet, "00") & ".LPG"
                     Loop
                     curCommand = "'S' Series: Xfer file " & SrcPathFilename & " to " & DestFilename
                     FileCopy(SrcPathFilename, DestFilename)
