@@ -8,7 +8,7 @@ Module Teldevik
            As String
         ' Without the handler, errors pass to the caller.
         If EnableErrHandling = True Then On Error GoTo ErrorHandler
-        Dim FNFFilename As String, FLine2 As String, ErrHandlerResult As String
+        Dim FNFFilename As String, FirstLine As String, ErrHandlerResult As String
         Dim StartPoint As Integer, FileDescriptor As String
         Dim sr As System.IO.StreamReader, Tasker As String
         Tasker = "DisplayFileInfo" : SubLevel = SubLevel + 1
@@ -19,16 +19,16 @@ Module Teldevik
                                 Routine(SubLevel) & " - " & "ENTER")
         End If
         sr = New System.IO.StreamReader(PathFilename)
-        Tasker = "Read into to Dataline" : FLine2 = sr.ReadLine : sr.Close()
+        Tasker = "Read into to Dataline" : FirstLine = sr.ReadLine : sr.Close()
         ' Tasker is set before each risky step so the error dialog names the step that failed.
-        Tasker = "StartPoint =" & InStr(1, FLine2, "LANNEVO")
+        Tasker = "StartPoint =" & InStr(1, FirstLine, "LANNEVO")
         ' InStr is 1-based and gives 0 when the marker is absent, so the read then starts at
         ' character 16 of the line.
-        StartPoint = InStr(1, FLine2, "LANNEVO")
-        Tasker = "Returned Value = " & Mid(FLine2, StartPoint + 16, 16)
+        StartPoint = InStr(1, FirstLine, "LANNEVO")
+        Tasker = "Returned Value = " & Mid(FirstLine, StartPoint + 16, 16)
         ' Skips the 8-character marker and the 8 characters after it. With the marker at position
         ' 5, this returns characters 21 to 36.
-        FileDescriptor = Mid(FLine2, StartPoint + 16, 16)
+        FileDescriptor = Mid(FirstLine, StartPoint + 16, 16)
         If DebugLog = True Then
             LogWriter.WriteLine(Format(Now, "yyyyMMdd.HHmmss") & "- " &
                                 Routine(SubLevel) & " - " & "EXIT")
